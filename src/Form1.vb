@@ -550,14 +550,13 @@ Partial Public Class Form1
         popFrm.labelPhone.Text = CStr(cd.iLine) & ": " & cd.oName.Trim() & " " & cd.oPhone.Trim()
         ' The track bar is in seconds (minimum 1), e.g. 5 gives 5000 ms.
         popFrm.Timer1.Interval = TrackBar1.Value * 1000
-        popFrm.ShowDialog()
+        popFrm.Show()
         popFrm.Timer1.Start()
 
     End Sub
 
     Private Sub ParseData(ByVal data As String)
 
-        Dim secondThread As Threading.Thread
         Dim logOn As Boolean = True
         Dim logging As Boolean = False
         Dim fColor As System.Drawing.Color
@@ -624,10 +623,8 @@ Partial Public Class Form1
         historyUpdate(data, fColor)
 
         If logging And checkPop.Checked Then
-            ' popForm blocks on ShowDialog, so it runs on its own thread to keep serial and
-            ' network events flowing.
-            secondThread = New Threading.Thread(AddressOf Me.popForm)
-            secondThread.Start()
+            ' popForm runs on the UI thread, which owns the popup and its timer.
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.popForm))
         End If
     End Sub
 
@@ -642,7 +639,7 @@ Partial Public Class Form1
         cd.iLine = iLine
         ' Folds higher line numbers onto the four display rows, e.g. 5 becomes 1 and 6 becomes 2.
         ' cd.iLine keeps the unfolded number for the popup position.
-        If iLine > 4 Then iLine = iLine Mod 4
+        If iLine > 4 Then iLine = (iLine - 1) Mod 4 + 1
         Try
 
             ' If no record has been parsed yet, oSE is Nothing, the call throws, and the row is
@@ -990,7 +987,7 @@ Partial Public Class Form1
 
     Private Sub textPort_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles textPort.TextChanged
 
-        If ComboBox1.Text.Equals("Net CLient") Then
+        If ComboBox1.Text.Equals("Net Client") Then
             Dim portnum As Integer
             Try
                 portnum = CInt(textPort.Text)
