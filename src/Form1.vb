@@ -492,7 +492,11 @@ Partial Public Class Form1
     End Sub
     'Callback function fires during Com Event
     Private Sub moRS232_CommEvent(ByVal source As Rs232, ByVal Mask As Rs232.EventMasks) Handles moRS232.CommEvent
-
+        ' Raised on Rs232's reading thread; the bytes are handled on the UI thread, which owns the controls.
+        If Me.InvokeRequired Then
+            Me.Invoke(New CommEventUpdate(AddressOf moRS232_CommEvent), source, Mask)
+            Return
+        End If
         ' A line feed (0x0A) ends a record and hands it to ParseData; a carriage return (0x0D) is
         ' dropped; every other byte is appended through Chr.
         If (Mask And Rs232.EventMasks.RXChar) > 0 Then
@@ -906,6 +910,10 @@ Partial Public Class Form1
     ''' Records from other listeners are handled only in Net Client mode.
     ''' </summary>
     Private Sub BroadCaster_DataArrival(ByVal sData As String, ByVal bData() As Byte, ByVal sRemoteHost As String, ByVal nRemotePort As Integer) Handles BroadCaster.DataArrival
+        If Me.InvokeRequired Then
+            Me.Invoke(New Nsock.DataArrivalEventHandler(AddressOf BroadCaster_DataArrival), sData, bData, sRemoteHost, nRemotePort)
+            Return
+        End If
 
         Const show_sender = True
         If netclient Then

@@ -120,7 +120,11 @@ Public Class Rs232
             Dim input(count - 1) As Byte
             Array.Copy(buf, input, count)
             mabInput = input
-            RaiseEvent CommEvent(Me, EventMasks.RXChar)
+            Try
+                RaiseEvent CommEvent(Me, EventMasks.RXChar)
+            Catch ex As Exception When Not mbEvents
+                ' Events were disabled, as the form closed, while this one was on its way.
+            End Try
         End While
     End Sub
 
