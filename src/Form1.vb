@@ -986,11 +986,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
-        ' Shown while still minimised, the window is hidden again by Form1_Resize, so it is
-        ' restored to normal and shown once more.
-        Me.Show()
-        Me.WindowState = FormWindowState.Normal
-        Application.DoEvents()
         Me.Show()
     End Sub
 

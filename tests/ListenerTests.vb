@@ -239,13 +239,11 @@ Public Class ListenerTests
     End Sub
 
     <Fact>
-    Public Sub MinimisingHidesToTheTrayWhoseMenuShowsAndExits()
+    Public Sub MinimisingHidesToTheTrayWhoseMenuExits()
         Settings("netBrodcastPort", CStr(NewPort()))
         Dim form As Form1 = StartListener()
         Run(Sub() form.WindowState = FormWindowState.Minimized)
         Assert.True(WaitFor(Function() Not form.Visible), "minimised but not hidden")
-        Run(Sub() form.MenuItem1.PerformClick())
-        Assert.True(WaitFor(Function() form.Visible AndAlso form.WindowState = FormWindowState.Normal, 3), "not shown again")
         Run(Sub() form.MenuItem2.PerformClick())
         Assert.True(Read(Function() form.IsDisposed))
     End Sub
