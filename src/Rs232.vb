@@ -28,7 +28,6 @@ Public Class Rs232
 
     Private moPort As New SerialPort
     Private mbEvents As Boolean
-    Private moReader As Threading.Thread
     Private mabInput() As Byte = New Byte() {}
 
     Public Property Port() As Integer
@@ -86,9 +85,9 @@ Public Class Rs232
     Public Sub EnableEvents()
         If mbEvents Then Return
         mbEvents = True
-        moReader = New Threading.Thread(AddressOf ReadPort)
-        moReader.IsBackground = True
-        moReader.Start()
+        Dim reader As New Threading.Thread(AddressOf ReadPort)
+        reader.IsBackground = True
+        reader.Start()
     End Sub
 
     Public Sub DisableEvents()
