@@ -92,6 +92,8 @@ Public Class Nsock
                 RaiseEvent DataArrival(MyDataString, DataArray, GetEndPoint.Address.ToString, GetEndPoint.Port)
             Catch ex As System.NullReferenceException
                 MyState = SocketStates.NotBound
+            Catch ex As System.Net.Sockets.SocketException When MyState = SocketStates.NotBound
+                ' StopSocket closed the socket under this Receive.
             End Try
         End While
 
