@@ -26,20 +26,18 @@ Public Class NetworkTests
     End Function
 
     <Fact>
-    Public Sub NsockRaisesDataArrivalForWhatSendTextSendsAndCloseFreesThePort()
+    Public Sub NsockRaisesDataArrivalForWhatSendTextSendsAndStopSocketOrCloseFreesThePort()
         Dim port As Integer = NewPort()
         Dim heard As New Concurrent.BlockingCollection(Of String)
-        Dim first As New Nsock()
-        AddHandler first.DataArrival, Sub(text, bytes, host, remotePort) heard.Add(text & "|" & bytes.Length & "|" & host)
-        first.Bind(port)
-        Assert.Equal("hello|5|127.0.0.1", SendUntilHeard(first, port, heard))
-        first.close()
-
-        Dim second As New Nsock()
-        AddHandler second.DataArrival, Sub(text, bytes, host, remotePort) heard.Add(text)
-        second.Bind(port)
-        Assert.Equal("hello", SendUntilHeard(second, port, heard))
-        second.close()
+        ' Each binds the port that the one before it stopped with, so the port must be free again.
+        For Each stopping As Action(Of Nsock) In {Sub(sock) sock.StopSocket(), Sub(sock) sock.close(), Sub(sock) sock.close()}
+            Dim listener As New Nsock()
+            AddHandler listener.DataArrival, Sub(text, bytes, host, remotePort) heard.Add(text & "|" & bytes.Length & "|" & host)
+            listener.Bind(port)
+            Assert.Equal("hello|5|127.0.0.1", SendUntilHeard(listener, port, heard))
+            stopping(listener)
+            Assert.Equal(Nsock.SocketStates.NotBound, listener.State)
+        Next
     End Sub
 
     <Fact>
