@@ -21,9 +21,8 @@ Public Class ListenerTests
     Public Sub StartRestoresTheSavedSettings()
         Dim port As Integer = NewPort()
         Dim log As String = IO.Path.GetFullPath("start.log")
-        Settings("netBrodcastPort", CStr(port), "logFile", log, "logIsChecked", "1", "popsIsChecked", "1", "netBrodcast", "1",
+        form = StartNetClient(port, "logFile", log, "logIsChecked", "1", "popsIsChecked", "1", "netBrodcast", "1",
                  "popFColor", CStr(Color.Red.ToArgb()), "popBColor", CStr(Color.Yellow.ToArgb()), "popTime", "7")
-        form = StartListener()
         Assert.Equal({"Net Client", CStr(port), "127.0.0.1", log, "7 sec"},
                      Read(Function() {form.ComboBox1.Text, form.textPort.Text, form.ComboBox2.Text, form.textLog.Text, form.Label10.Text}))
         Assert.Equal({True, True, True}, Read(Function() {form.checkLog.Checked, form.checkPop.Checked, form.checkBroadcast.Checked}))
@@ -108,8 +107,7 @@ Public Class ListenerTests
     <Fact>
     Public Sub NetClientShowsRecordsWithTheirSenderAndFollowsThePort()
         Dim port As Integer = NewPort()
-        Settings("netBrodcastPort", CStr(port))
-        form = StartListener()
+        form = StartNetClient(port)
         Run(Sub() form.checkSender.Checked = True)
         Dim record As String = Comprehensive("01", "O", "S", "770-555-1212", "JOHN SMITH")
         SendRecord(port, record)
@@ -142,8 +140,7 @@ Public Class ListenerTests
         Dim port As Integer = NewPort()
         Dim log As String = IO.Path.GetFullPath("listener.log")
         IO.File.WriteAllText(log, "earlier" & Environment.NewLine)
-        Settings("netBrodcastPort", CStr(port), "logIsChecked", "1", "logFile", log)
-        form = StartListener()
+        form = StartNetClient(port, "logIsChecked", "1", "logFile", log)
         Dim record As String = Comprehensive("01", "O", "S", "770-555-1212", "JOHN SMITH")
         SendRecord(port, record)
         Assert.True(WaitFor(Function() form.RichTextBox1.Text.Contains(record)))
@@ -157,8 +154,7 @@ Public Class ListenerTests
     <Fact>
     Public Sub AnInboundCallPopsUpInTheChosenColoursForTheChosenSeconds()
         Dim port As Integer = NewPort()
-        Settings("netBrodcastPort", CStr(port), "popsIsChecked", "1", "popFColor", CStr(Color.Red.ToArgb()), "popBColor", CStr(Color.Yellow.ToArgb()))
-        form = StartListener()
+        form = StartNetClient(port, "popsIsChecked", "1", "popFColor", CStr(Color.Red.ToArgb()), "popBColor", CStr(Color.Yellow.ToArgb()))
         Run(Sub()
                 form.TrackBar1.Value = 2
                 Raise(form.TrackBar1, "OnScroll", EventArgs.Empty)
@@ -182,8 +178,7 @@ Public Class ListenerTests
     <Fact>
     Public Sub ClearWindowCompactModeAndTheSettingsTab()
         Dim port As Integer = NewPort()
-        Settings("netBrodcastPort", CStr(port))
-        form = StartListener()
+        form = StartNetClient(port)
         Dim record As String = Comprehensive("01", "O", "S", "770-555-1212", "JOHN SMITH")
         SendRecord(port, record)
         Assert.True(WaitFor(Function() form.textName1.Text <> ""))
@@ -201,8 +196,7 @@ Public Class ListenerTests
 
     <Fact>
     Public Sub MinimisingHidesToTheTrayWhoseMenuExits()
-        Settings("netBrodcastPort", CStr(NewPort()))
-        form = StartListener()
+        form = StartNetClient(NewPort())
         Run(Sub() form.WindowState = FormWindowState.Minimized)
         Assert.True(WaitFor(Function() Not form.Visible), "minimised but not hidden")
         Run(Sub() form.MenuItem2.PerformClick())
@@ -211,8 +205,7 @@ Public Class ListenerTests
 
     <Fact>
     Public Sub CloseSavesTheSettingsForTheNextStart()
-        Settings("netBrodcastPort", CStr(NewPort()))
-        form = StartListener()
+        form = StartNetClient(NewPort())
         Dim port As Integer = NewPort()
         Run(Sub()
                 form.textPort.Text = CStr(port)

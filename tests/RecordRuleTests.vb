@@ -9,8 +9,7 @@ Public Class RecordRuleTests
     Private form As Form1
 
     Private Sub Start(ByVal ParamArray settingPairs() As String)
-        Settings(settingPairs.Concat({"netBrodcastPort", CStr(port)}).ToArray())
-        form = StartListener()
+        form = StartNetClient(port, settingPairs)
     End Sub
 
     Private Sub Shows(ByVal record As String)

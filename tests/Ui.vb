@@ -83,6 +83,12 @@ Friend Module Ui
         Return form
     End Function
 
+    ''' <summary>Starts a Net Client listener on this port, with these settings besides.</summary>
+    Function StartNetClient(ByVal port As Integer, ByVal ParamArray settingPairs() As String) As Form1
+        Settings(settingPairs.Concat({"netBrodcastPort", CStr(port)}).ToArray())
+        Return StartListener()
+    End Function
+
     Sub Close(ByVal form As Form)
         Run(Sub() If Not form.IsDisposed Then form.Close())
     End Sub
