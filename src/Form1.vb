@@ -636,7 +636,7 @@ Partial Public Class Form1
         Dim iLine As Integer = 0
         Try
             iLine = Integer.Parse(cd.oLine)
-        Catch ex As System.ArgumentNullException
+        Catch ex As Exception When cd.oLine = ""
             iLine = 1
         End Try
 

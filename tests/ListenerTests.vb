@@ -195,6 +195,17 @@ Public Class ListenerTests
     End Sub
 
     <Fact>
+    Public Sub ALineThatIsNoRecordAfterClearWindowLeavesTheListenerRunning()
+        Using unit As New Unit()
+            StartOnUnit()
+            Run(Sub() form.Button1.PerformClick())
+            unit.Type("hello unit")
+            unit.Type(Comprehensive("02", "O", "S", "770-555-1212", "JOHN SMITH"))
+            Assert.True(WaitFor(Function() form.textName2.Text = "JOHN SMITH     "))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MinimisingHidesToTheTrayWhoseMenuExits()
         form = StartNetClient(NewPort())
         Run(Sub() form.WindowState = FormWindowState.Minimized)
