@@ -986,6 +986,12 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+        ' Until the window manager has taken the window out of its iconic state, WindowState still
+        ' reads Minimized, and Show would iconify it again and Form1_Resize hide it.
+        Me.WindowState = FormWindowState.Normal
+        Do While Me.WindowState = FormWindowState.Minimized
+            Application.DoEvents()
+        Loop
         Me.Show()
     End Sub
 

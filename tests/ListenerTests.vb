@@ -206,10 +206,14 @@ Public Class ListenerTests
     End Sub
 
     <Fact>
-    Public Sub MinimisingHidesToTheTrayWhoseMenuExits()
+    Public Sub MinimisingHidesToTheTrayWhoseMenuShowsAndExits()
         form = StartNetClient(NewPort())
         Run(Sub() form.WindowState = FormWindowState.Minimized)
         Assert.True(WaitFor(Function() Not form.Visible), "minimised but not hidden")
+        Run(Sub() form.MenuItem1.PerformClick())
+        ' Long enough for the window manager's answers, and a Resize that would hide it again.
+        Threading.Thread.Sleep(1000)
+        Assert.Equal({True, FormWindowState.Normal}, Read(Function() New Object() {form.Visible, form.WindowState}))
         Run(Sub() form.MenuItem2.PerformClick())
         Assert.True(Read(Function() form.IsDisposed))
     End Sub
