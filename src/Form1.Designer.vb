@@ -499,7 +499,7 @@ Partial Class Form1
         '
         Me.Label9.Location = New System.Drawing.Point(3, 8)
         Me.Label9.Name = "Label9"
-        Me.Label9.Size = New System.Drawing.Size(96, 12)
+        Me.Label9.Size = New System.Drawing.Size(96, 13)
         Me.Label9.TabIndex = 24
         Me.Label9.Text = "Network Address:"
         '
@@ -657,7 +657,7 @@ Partial Class Form1
         Me.linkSize.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.linkSize.Location = New System.Drawing.Point(256, 1)
         Me.linkSize.Name = "linkSize"
-        Me.linkSize.Size = New System.Drawing.Size(88, 12)
+        Me.linkSize.Size = New System.Drawing.Size(88, 13)
         Me.linkSize.TabIndex = 22
         Me.linkSize.TabStop = True
         Me.linkSize.Text = "Compact Mode"

@@ -11,7 +11,7 @@ mkdir -p "$top/run" && cd "$top/run"
 rm -rf home COM1 && mkdir home
 (
     while [ ! -e COM1 ]; do sleep 0.2; done
-    HOME="$PWD/home" LD_PRELOAD="$top/stubs/bin/ptyioctl.so" MONO_IOMAP=all mono "$top/src/bin/Debug/net48/NETlistener.exe"
+    HOME="$PWD/home" FONTCONFIG_FILE="$top/fonts.conf" LD_PRELOAD="$top/stubs/bin/ptyioctl.so" MONO_IOMAP=all mono "$top/src/bin/Debug/net48/NETlistener.exe"
     kill $$
 ) &
 exec mono "$top/stubs/bin/Debug/net48/CallerIdUnit.exe" COM1

@@ -182,6 +182,10 @@ Public Class ListenerTests
         Dim record As String = Comprehensive("01", "O", "S", "770-555-1212", "JOHN SMITH")
         SendRecord(port, record)
         Assert.True(WaitFor(Function() form.textName1.Text <> ""))
+        ' Mono lays the form out again from its font: Clear Window must stay inside its page, and a
+        ' link lower than its font shows no text.
+        Assert.True(Read(Function() form.TabPage1.ClientRectangle.Contains(form.Button1.Bounds)), "Clear Window lies outside the Activity page")
+        Assert.True(Read(Function() form.linkSize.Height >= form.linkSize.Font.Height), "the Compact Mode link is lower than its font")
         Run(Sub() form.Button1.PerformClick())
         Assert.StartsWith("Window Cleared: ", Read(Function() form.RichTextBox1.Text))
         Assert.DoesNotContain(record, Read(Function() form.RichTextBox1.Text))
