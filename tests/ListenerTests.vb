@@ -7,10 +7,6 @@ Public Class ListenerTests
 
     Private form As Form1
 
-    Private Function Toggles() As Boolean()
-        Return Read(Function() Enumerable.Range(0, 11).Select(Function(i) CType(form.FindControl("toggleBox" & i, form), CheckBox).Checked).ToArray())
-    End Function
-
     Private Sub StartOnUnit(ByVal ParamArray settingPairs() As String)
         Settings(settingPairs.Concat({"comPort", "1"}).ToArray())
         form = StartListener()
@@ -34,7 +30,7 @@ Public Class ListenerTests
         Using unit As New Unit()
             StartOnUnit()
             Assert.Equal("Ver 1.2 EcxUdasobkT", Read(Function() form.labelVT.Text))
-            Assert.Equal({False, True, False, False, True, False, False, False, False, False, False}, Toggles())
+            Assert.Equal({False, True, False, False, True, False, False, False, False, False, False}, Toggles(form))
         End Using
     End Sub
 

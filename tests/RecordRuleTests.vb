@@ -50,7 +50,7 @@ Public Class RecordRuleTests
         Dim version As String = "1.2 ecXudASOBKt   04 12/14 10:30:45"
         Shows(version)
         Assert.Equal("Ver 1.2 ecXudASOBKt", Read(Function() form.labelVT.Text))
-        Assert.Equal(Enumerable.Repeat(True, 11), Read(Function() Enumerable.Range(0, 11).Select(Function(i) CType(form.FindControl("toggleBox" & i, form), CheckBox).Checked).ToArray()))
+        Assert.Equal(Enumerable.Repeat(True, 11), Toggles(form))
         Assert.Equal({True, False}, Read(Function() {form.toggleBox9.Enabled, form.toggleBox6.Enabled}))
         Assert.Equal({"04", version}, Row(4).Where(Function(value, i) i = 0 OrElse i = 3))
         Assert.Equal({Color.DarkGoldenrod, Color.DarkGoldenrod}, {RowColour(4), HistoryColour(version)})

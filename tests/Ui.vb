@@ -124,6 +124,11 @@ Friend Module Ui
         Return line & " " & io & " " & se & " 0012 G 03 12/14 10:30 AM " & number.PadRight(15) & name.PadRight(15)
     End Function
 
+    ''' <summary>Whether each of the eleven option boxes is checked, toggleBox0 first.</summary>
+    Function Toggles(ByVal form As Form1) As Boolean()
+        Return Read(Function() Enumerable.Range(0, 11).Select(Function(i) CType(form.FindControl("toggleBox" & i, form), CheckBox).Checked).ToArray())
+    End Function
+
     Function OpenForm(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().FirstOrDefault()
     End Function
