@@ -116,6 +116,8 @@ Public Class Rs232
                 ' The port was closed, or the device went away.
                 Exit While
             End Try
+            ' Mono reads no bytes, without throwing, once the device went away.
+            If count = 0 Then Exit While
             Dim input(count - 1) As Byte
             Array.Copy(buf, input, count)
             mabInput = input
