@@ -42,7 +42,8 @@ Public Class ListenerTests
         Dim errorBox As Func(Of Form) = Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Connection Error")
         Assert.True(WaitFor(Function() errorBox() IsNot Nothing))
         Run(Sub() errorBox().Close())
-        Assert.True(WaitFor(Function() form.Visible AndAlso form.Enabled))
+        ' Mono's box goes on serving invokes for a while after it closes: wait for the end of Load.
+        Assert.True(WaitFor(Function() form.BroadCaster IsNot Nothing AndAlso form.Visible AndAlso form.Enabled))
         Run(Sub() form.Button1.PerformClick())
         Assert.StartsWith("Window Cleared: ", Read(Function() form.RichTextBox1.Text))
     End Sub
