@@ -15,7 +15,7 @@ Public Class Nsock
 #End Region
 
 #Region "Private Variables"
-    Private MySocket As System.Net.Sockets.UdpClient = New System.Net.Sockets.UdpClient
+    Private MySocket As System.Net.Sockets.UdpClient
     Private GetSocket As System.Net.Sockets.UdpClient
     Private iLocalPort As Integer = 0
     Private MyState As SocketStates
@@ -52,11 +52,12 @@ Public Class Nsock
 
     ''' <summary>
     ''' Zero keeps the previously set port. The loop starts only from NotBound, so repeated calls
-    ''' don't start a second one.
+    ''' don't start a second one; after StopSocket a new loop starts on a thread of its own.
     ''' </summary>
     Public Function Bind(Optional ByVal nLocalPort1 As Integer = 0) As Object
         If nLocalPort1 <> 0 Then iLocalPort = nLocalPort1
         If MyState = SocketStates.NotBound Then
+            MyThread = New System.Threading.Thread(AddressOf GetData)
             MyState = SocketStates.Bound
             MyThread.Start
         End If
@@ -84,7 +85,8 @@ Public Class Nsock
             MessageBox.Show("Could not open Network Port! " & ex.ToString)
         End Try
 
-        While MyState = SocketStates.Bound
+        ' A loop that a later Bind has replaced ends too.
+        While MyState = SocketStates.Bound AndAlso MyThread Is System.Threading.Thread.CurrentThread
             Try
                 DataArray = GetSocket.Receive(GetEndPoint)
                 ' Bytes above 127 decode as "?", so the raw bytes are passed along too.
@@ -92,8 +94,8 @@ Public Class Nsock
                 RaiseEvent DataArrival(MyDataString, DataArray, GetEndPoint.Address.ToString, GetEndPoint.Port)
             Catch ex As System.NullReferenceException
                 MyState = SocketStates.NotBound
-            Catch ex As System.Net.Sockets.SocketException When MyState = SocketStates.NotBound
-                ' StopSocket closed the socket under this Receive.
+            Catch ex As Exception When MyState = SocketStates.NotBound OrElse MyThread IsNot System.Threading.Thread.CurrentThread
+                ' StopSocket closed the socket under this Receive, or before it.
             End Try
         End While
 

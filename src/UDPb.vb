@@ -91,6 +91,7 @@ Public Class UDPb
         Catch ex As SocketException
             RaiseEvent MessageFailed() ' send a message that it failed
         End Try
+        myClient.Close()
        
         MyBase.Finalize()
     End Sub

@@ -36,6 +36,10 @@ Public Class NetworkTests
             listener.Bind(port)
             Assert.Equal("hello|5|127.0.0.1", SendUntilHeard(listener, port, heard))
             stopping(listener)
+            ' Once stopped it binds again, on the port it had.
+            listener.Bind()
+            Assert.Equal("hello|5|127.0.0.1", SendUntilHeard(listener, port, heard))
+            stopping(listener)
             Assert.Equal(Nsock.SocketStates.NotBound, listener.State)
         Next
     End Sub
@@ -44,6 +48,11 @@ Public Class NetworkTests
     Public Sub UDPbSendsAndReportsMessageSentOrMessageFailed()
         Dim port As Integer = NewPort()
         Using receiver As UdpClient = Listen(port)
+            Dim openFiles As Func(Of Integer) = Function() IO.Directory.GetFileSystemEntries("/proc/self/fd").Length
+            ' What earlier tests left for finalizers to close is closed first.
+            GC.Collect()
+            GC.WaitForPendingFinalizers()
+            Dim opened As Integer = openFiles()
             Dim outcomes As New List(Of String)
             For Each message As String In {"hello", New String("x"c, 70000)}
                 Dim sender As New UDPb("127.0.0.1", CShort(port), message)
@@ -52,6 +61,8 @@ Public Class NetworkTests
                 sender.SendMessage()
             Next
             Assert.Equal({"sent", "failed"}, outcomes)
+            ' Each sender closed its socket.
+            Assert.Equal(opened, openFiles())
             Assert.Equal("hello", ReceiveText(receiver))
         End Using
     End Sub
