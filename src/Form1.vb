@@ -290,7 +290,7 @@ Partial Public Class Form1
 
         'Get and set previous log settings
         textLog.Text = GetSetting("WCListenerNET", "settings", "logFile", App_Path() & "whozzcalling.log")
-        ComboBox2.Text = GetSetting("WCListenerNET", "settings", "nethost", "")
+        ComboBox2.Text = GetSetting("WCListenerNET", "settings", "nethost", ComboBox2.Text)
         If GetSetting("WCListenerNET", "settings", "netBrodcast", "1").Equals("1") Then
             checkBroadcast.Checked = True
         End If
@@ -636,7 +636,7 @@ Partial Public Class Form1
         Dim iLine As Integer = 0
         Try
             iLine = Integer.Parse(cd.oLine)
-        Catch ex As Exception When cd.oLine = ""
+        Catch ex As Exception
             iLine = 1
         End Try
 
@@ -892,6 +892,7 @@ Partial Public Class Form1
                 oLogFile = File.AppendText(textLog.Text)
             Catch ex As Exception
                 MessageBox.Show("ERROR TRYING TO OPEN LOG FILE: " & ex.ToString())
+                checkLog.Checked = False
             End Try
 
             logData("LOGFILE STARTED: " & System.DateTime.Now)

@@ -37,13 +37,7 @@ Public Class ListenerTests
     <Fact>
     Public Sub APortThatCannotOpenShowsConnectionErrorAndStaysUsable()
         Settings("comPort", "2")
-        form = Read(Function() New Form1())
-        Post(Sub() form.Show())
-        Dim errorBox As Func(Of Form) = Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Connection Error")
-        Assert.True(WaitFor(Function() errorBox() IsNot Nothing))
-        Run(Sub() errorBox().Close())
-        ' Mono's box goes on serving invokes for a while after it closes: wait for the end of Load.
-        Assert.True(WaitFor(Function() form.BroadCaster IsNot Nothing AndAlso form.Visible AndAlso form.Enabled))
+        form = StartPastBox("Connection Error", Function(started) started.BroadCaster IsNot Nothing)
         Run(Sub() form.Button1.PerformClick())
         Assert.StartsWith("Window Cleared: ", Read(Function() form.RichTextBox1.Text))
     End Sub
@@ -146,6 +140,13 @@ Public Class ListenerTests
         Assert.Equal("earlier", lines(0))
         Assert.StartsWith("LOGFILE STARTED: ", lines(1))
         Assert.Contains(record, lines)
+
+        ' A log file that can't be opened: after its box, logging is off and records still show.
+        Settings("logIsChecked", "1", "logFile", IO.Path.GetFullPath("missing/listener.log"), "netBrodcastPort", CStr(port), "popTime", "7")
+        form = StartPastBox("", Function(started) started.TrackBar1.Value = 7)
+        Assert.Equal({False, True}, Read(Function() {form.checkLog.Checked, form.textLog.Enabled}))
+        SendRecord(port, record)
+        Assert.True(WaitFor(Function() form.RichTextBox1.Text.Contains(record)))
     End Sub
 
     <Fact>

@@ -117,6 +117,9 @@ Public Class RecordRuleTests
         Shows(Comprehensive("08", "O", "S", "770-555-1212", "EIGHT"))
         Shows(Comprehensive("02", "O", "S", "770-555-1212", "TWO"))
         Assert.Equal({"05", "08", "02"}, {Row(1)(0), Row(4)(0), Row(2)(0)})
+        ' One that is no number goes to the first row.
+        Shows(Comprehensive("XX", "O", "S", "770-555-1212", "NO LINE"))
+        Assert.Equal("XX", Row(1)(0))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

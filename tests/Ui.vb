@@ -30,8 +30,18 @@ Friend Module Ui
         Return host
     End Function
 
+    ''' <summary>
+    ''' Runs this on the UI thread and waits for it, but fails instead of waiting for good once that
+    ''' thread is gone, as an exception that Load lets out ends it.
+    ''' </summary>
+    Private Function OnUi(ByVal method As [Delegate]) As Object
+        Dim result As IAsyncResult = marshal.BeginInvoke(method)
+        Assert.True(result.AsyncWaitHandle.WaitOne(30000), "the UI thread does not answer")
+        Return marshal.EndInvoke(result)
+    End Function
+
     Sub Run(ByVal action As Action)
-        marshal.Invoke(action)
+        OnUi(action)
     End Sub
 
     Sub Post(ByVal action As Action)
@@ -39,7 +49,7 @@ Friend Module Ui
     End Sub
 
     Function Read(Of T)(ByVal getter As Func(Of T)) As T
-        Return CType(marshal.Invoke(getter), T)
+        Return CType(OnUi(getter), T)
     End Function
 
     Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Double = 10) As Boolean
@@ -80,6 +90,21 @@ Friend Module Ui
         Dim form As Form1 = Read(Function() New Form1())
         Post(Sub() form.Show())
         Assert.True(WaitFor(Function() form.Visible), "the listener did not start")
+        Return form
+    End Function
+
+    ''' <summary>
+    ''' Shows a new Form1 whose Load shows a message box with this caption, and closes the box.
+    ''' Mono's box goes on serving invokes for a while after it closes, so this waits until the
+    ''' end of Load shows too.
+    ''' </summary>
+    Function StartPastBox(ByVal caption As String, ByVal loaded As Func(Of Form1, Boolean)) As Form1
+        Dim form As Form1 = Read(Function() New Form1())
+        Post(Sub() form.Show())
+        Dim box As Func(Of Form) = Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f IsNot form AndAlso f.Text = caption)
+        Assert.True(WaitFor(Function() box() IsNot Nothing), "no box: " & caption)
+        Run(Sub() box().Close())
+        Assert.True(WaitFor(Function() form.Visible AndAlso form.Enabled AndAlso loaded(form)), "Load did not end")
         Return form
     End Function
 
