@@ -23,7 +23,7 @@ Public Class UDPb
 
 #Region "Private Variables"
     Private _NetIPAddress As String
-    Private _Port As Short
+    Private _Port As Integer
     Private _BroadcastMessage As String
     Private myClient As UdpClient = New UdpClient
   
@@ -40,11 +40,11 @@ Public Class UDPb
         End Set
     End Property
 
-    Property Port() As Short
+    Property Port() As Integer
         Get
             Return _Port
         End Get
-        Set(ByVal Value As Short)
+        Set(ByVal Value As Integer)
             _Port = Value
         End Set
     End Property
@@ -61,10 +61,7 @@ Public Class UDPb
 
 #Region "Public Functions"
 
-    ''' <summary>
-    ''' Port is a Short, so only ports up to 32767 can be given.
-    ''' </summary>
-    Sub New(ByVal IP_Address As String, ByVal PortNumber As Short, ByVal Msg As String)
+    Sub New(ByVal IP_Address As String, ByVal PortNumber As Integer, ByVal Msg As String)
         NetIPAddress = IP_Address
         Port = PortNumber
         BroadcastMessage = Msg
@@ -73,7 +70,7 @@ Public Class UDPb
     ''' <summary>
     ''' BroadcastMessage stays Nothing here and must be set before SendMessage.
     ''' </summary>
-    Sub New(ByVal IP_Address As String, ByVal PortNumber As Short)
+    Sub New(ByVal IP_Address As String, ByVal PortNumber As Integer)
         NetIPAddress = IP_Address
         Port = PortNumber
     End Sub

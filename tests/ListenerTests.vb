@@ -80,7 +80,8 @@ Public Class ListenerTests
 
     <Fact>
     Public Sub ASerialListenerRebroadcastsEachRecord()
-        Dim port As Integer = NewPort()
+        ' Above 32767, which a Short can't hold.
+        Dim port As Integer = NewPort() + 32768
         Using unit As New Unit(), receiver As New UdpClient(New IPEndPoint(IPAddress.Loopback, port))
             receiver.Client.ReceiveTimeout = 5000
             StartOnUnit("netBrodcast", "1", "netBrodcastPort", CStr(port))

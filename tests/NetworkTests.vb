@@ -55,7 +55,7 @@ Public Class NetworkTests
             Dim opened As Integer = openFiles()
             Dim outcomes As New List(Of String)
             For Each message As String In {"hello", New String("x"c, 70000)}
-                Dim sender As New UDPb("127.0.0.1", CShort(port), message)
+                Dim sender As New UDPb("127.0.0.1", port, message)
                 AddHandler sender.MessageSent, Sub() outcomes.Add("sent")
                 AddHandler sender.MessageFailed, Sub() outcomes.Add("failed")
                 sender.SendMessage()
