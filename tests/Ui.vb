@@ -170,7 +170,7 @@ Friend Class Unit
     Private ReadOnly process As Process
 
     Sub New()
-        Dim start As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CallerIdUnit.exe") & """ COM1")
+        Dim start As New ProcessStartInfo("mono", """" & IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Unit).Assembly.Location), "CallerIdUnit.exe") & """ COM1")
         start.UseShellExecute = False
         start.RedirectStandardInput = True
         start.RedirectStandardOutput = True
