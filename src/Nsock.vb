@@ -78,10 +78,11 @@ Public Class Nsock
         ' Receive overwrites this with the sender's address and port for each datagram.
         Dim GetEndPoint As New System.Net.IPEndPoint(System.Net.IPAddress.Any, 0)
         Try
-            ' If the port can't be opened, GetSocket stays Nothing, and the first Receive's
+            ' If the port can't be opened, GetSocket is Nothing, and the first Receive's
             ' NullReferenceException sets NotBound.
             GetSocket = New System.Net.Sockets.UdpClient(iLocalPort)
         Catch ex As System.Net.Sockets.SocketException
+            GetSocket = Nothing
             MessageBox.Show("Could not open Network Port! " & ex.ToString)
         End Try
 
