@@ -851,7 +851,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles labelVT.LinkClicked
+    Private Sub labelVT_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles labelVT.LinkClicked
         SendVersionRequest()
     End Sub
 
@@ -953,7 +953,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked_2(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkSize.LinkClicked
+    Private Sub linkSize_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkSize.LinkClicked
         If linkSize.Text = "Compact Mode" Then
             Me.Height = 176
             linkSize.Text = "Full Mode"
@@ -1021,7 +1021,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked_1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkColor.LinkClicked
+    Private Sub linkColor_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkColor.LinkClicked
 
         Dim oColorDialog As New System.Windows.Forms.ColorDialog
         oColorDialog.AllowFullOpen = True
@@ -1048,7 +1048,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub LinkLabel1_LinkClicked_3(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkBcolor.LinkClicked
+    Private Sub linkBcolor_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkBcolor.LinkClicked
         Dim oColorDialog As New System.Windows.Forms.ColorDialog
         oColorDialog.AllowFullOpen = True
         oColorDialog.ShowHelp = True

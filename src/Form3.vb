@@ -21,9 +21,9 @@ Public Class Form3
     End Sub
 
     ''' <summary>
-    ''' Runs on every visibility change, so showing the popup starts the 3000 ms countdown.
+    ''' Runs on every visibility change, so showing the popup starts its countdown.
     ''' </summary>
-    Private Sub Form1_Show(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+    Private Sub Form3_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
         Timer1.Enabled = True
     End Sub
 
