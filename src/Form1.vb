@@ -24,7 +24,6 @@ Partial Public Class Form1
         Public iLine As Integer
     End Structure
 #End Region
-    Dim miComPort As Integer
     Dim BufStr As String
     Public oLogFile As TextWriter
     Public cd As callData
@@ -37,7 +36,6 @@ Partial Public Class Form1
         Dim ipEntry As System.Net.IPHostEntry
         Dim ipAddr() As System.Net.IPAddress
         Dim sBroadcastIP As String
-        Dim iLastIndex As Integer
 
         strHostName = System.Net.Dns.GetHostName()
         Console.WriteLine("Host Name: " & strHostName)
@@ -118,9 +116,9 @@ Partial Public Class Form1
         If str.StartsWith("?") Then
             trimChars = trimChars(str.Substring(1))
         ElseIf str.StartsWith("$") Then
-            trimChars = trimChars((str.Substring(1)))
+            trimChars = trimChars(str.Substring(1))
         ElseIf str.StartsWith("#") Then
-            trimChars = trimChars((str.Substring(1)))
+            trimChars = trimChars(str.Substring(1))
         Else
             trimChars = str
         End If
@@ -452,11 +450,11 @@ Partial Public Class Form1
 
                 With moRS232
                     .Port = ComboBox1.SelectedIndex
-                    .BaudRate = Integer.Parse("9600")
+                    .BaudRate = 9600
                     .DataBit = 8
                     .StopBit = Rs232.DataStopBit.StopBit_1
                     .Parity = Rs232.DataParity.Parity_None
-                    .Timeout = Integer.Parse("3000")
+                    .Timeout = 3000
                 End With
                 moRS232.Open()
                 moRS232.Dtr = True
@@ -518,8 +516,7 @@ Partial Public Class Form1
 
     Private Sub logData(ByVal data As String)
 
-        Dim logOn As Boolean = True
-        If checkLog.Checked = logOn Then
+        If checkLog.Checked = True Then
             oLogFile.WriteLine(data)
         End If
     End Sub
@@ -561,8 +558,7 @@ Partial Public Class Form1
 
     Private Sub ParseData(ByVal data As String)
 
-        Dim logOn As Boolean = True
-        Dim logging As Boolean = False
+        Dim popup As Boolean = False
         Dim fColor As System.Drawing.Color
 
         'This catches out of area and private numbers
@@ -591,7 +587,7 @@ Partial Public Class Form1
 
         ' Only a serial listener rebroadcasts. A net client never re-sends what it received, so
         ' listeners cannot echo calls back and forth.
-        If checkBroadcast.Checked = logOn And netclient = False Then
+        If checkBroadcast.Checked = True And netclient = False Then
             Try
                 '(sData As String, sHost As String, nPort As Integer)
                 BroadCaster.SendText(data, ComboBox2.Text, CInt(textPort.Text))
@@ -602,7 +598,7 @@ Partial Public Class Form1
 
         displayCallData()
 
-        ' Only inbound start records (S with I) set logging, which here gates only the popup.
+        ' Only inbound start records (S with I) raise the popup.
         ' Limited records have an empty oSE and always fall to grey.
         Select Case cd.oSE
             Case "S"
@@ -610,7 +606,7 @@ Partial Public Class Form1
                 Select Case cd.oIO
                     Case "I"
                         fColor = Color.Blue
-                        logging = True
+                        popup = True
                     Case "O"
                         fColor = Color.Green
                     Case "V"
@@ -626,7 +622,7 @@ Partial Public Class Form1
         End Select
         historyUpdate(data, fColor)
 
-        If logging And checkPop.Checked Then
+        If popup And checkPop.Checked Then
             ' popForm runs on the UI thread, which owns the popup and its timer.
             Me.BeginInvoke(New MethodInvoker(AddressOf Me.popForm))
         End If
@@ -876,8 +872,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub checkLog_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles checkLog.CheckedChanged
-        Const logOn = True
-        If checkLog.Checked = logOn Then
+        If checkLog.Checked = True Then
 
 
             textLog.Enabled = False
@@ -916,9 +911,8 @@ Partial Public Class Form1
             Return
         End If
 
-        Const show_sender = True
         If netclient Then
-            If checkSender.Checked = show_sender Then
+            If checkSender.Checked = True Then
                 ' historyTag adds no line break, so the sender tag and the record that ParseData
                 ' adds next share one history line.
                 historyTag("[" & sRemoteHost & "] ", Color.Red)
@@ -965,7 +959,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub historyUpdate(ByVal text As String, ByVal col As Color)
-        Dim texLength As Integer = text.Length
         Me.RichTextBox1.Focus()
         ' Moving the caret to the end before setting SelectionColor makes only the appended text
         ' take the colour.
@@ -978,7 +971,6 @@ Partial Public Class Form1
 
     Private Sub historyTag(ByVal text As String, ByVal col As System.Drawing.Color)
         text += " "
-        Dim texLength As Integer = text.Length
 
         RichTextBox1.SelectionStart = RichTextBox1.Text.Length
         RichTextBox1.SelectionColor = col
@@ -1033,8 +1025,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub checkPop_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles checkPop.CheckedChanged
-        Const show = True
-        If checkPop.Checked = show Then
+        If checkPop.Checked = True Then
             linkColor.Visible = True
             linkBcolor.Visible = True
             TrackBar1.Visible = True
