@@ -15,7 +15,6 @@ Public Class Nsock
 #End Region
 
 #Region "Private Variables"
-    Private MySocket As System.Net.Sockets.UdpClient
     Private GetSocket As System.Net.Sockets.UdpClient
     Private iLocalPort As Integer = 0
     Private MyState As SocketStates
@@ -42,10 +41,10 @@ Public Class Nsock
 
 #End Region
 
-#Region "Puclic Functions"
+#Region "Public Functions"
 
-    Public Function SendText(ByVal sValue As String, ByVal sRemoteHost As String, ByVal sRemotePort As Integer) As Object
-        bcast = New UDPb(sRemoteHost, sRemotePort, sValue) '// defined in a new class called UDPBroadcast.vb
+    Public Function SendText(ByVal sValue As String, ByVal sRemoteHost As String, ByVal nRemotePort As Integer) As Object
+        bcast = New UDPb(sRemoteHost, nRemotePort, sValue)
         bcast.SendMessage()
     End Function
 
@@ -54,8 +53,8 @@ Public Class Nsock
     ''' Zero keeps the previously set port. The loop starts only from NotBound, so repeated calls
     ''' don't start a second one; after StopSocket a new loop starts on a thread of its own.
     ''' </summary>
-    Public Function Bind(Optional ByVal nLocalPort1 As Integer = 0) As Object
-        If nLocalPort1 <> 0 Then iLocalPort = nLocalPort1
+    Public Function Bind(Optional ByVal nLocalPort As Integer = 0) As Object
+        If nLocalPort <> 0 Then iLocalPort = nLocalPort
         If MyState = SocketStates.NotBound Then
             MyThread = New System.Threading.Thread(AddressOf GetData)
             MyState = SocketStates.Bound

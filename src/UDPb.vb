@@ -89,8 +89,6 @@ Public Class UDPb
             RaiseEvent MessageFailed() ' send a message that it failed
         End Try
         myClient.Close()
-       
-        MyBase.Finalize()
     End Sub
 #End Region
 
