@@ -288,7 +288,6 @@ Partial Public Class Form1
 
         'Get and set previous log settings
         textLog.Text = GetSetting("WCListenerNET", "settings", "logFile", App_Path() & "whozzcalling.log")
-        ComboBox2.Text = GetSetting("WCListenerNET", "settings", "nethost", ComboBox2.Text)
         If GetSetting("WCListenerNET", "settings", "netBrodcast", "1").Equals("1") Then
             checkBroadcast.Checked = True
         End If
